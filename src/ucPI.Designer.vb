@@ -266,7 +266,7 @@ Partial Class ucPI
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.Controls.Add(Me.TableLayoutPanel1)
-        Me.Name = "ucPI"
+        MyBase.Name = "ucPI"
         Me.Size = New System.Drawing.Size(500, 244)
         Me.TableLayoutPanel1.ResumeLayout(False)
         Me.TableLayoutPanel1.PerformLayout()
