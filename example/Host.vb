@@ -11,7 +11,7 @@ Module Host
     <STAThread>
     Sub Main(args As String())
         sSettingsFile = args(0)
-        Dim oForm As New Form With {.Size = New Size(560, 480)}
+        Dim oForm As New Form With {.Size = New Size(800, 480)}
         oApp = oForm
         Dim oPlugin As New ucPI With {.Dock = DockStyle.Fill}
         AddHandler oPlugin.SettingsAction, AddressOf SettingsAction
