@@ -53,7 +53,8 @@ Public Module SqlServer
                         Case &H10 ' LOGIN7
                             bClose = Not Login(aMessage, sLogin, sPassword, w)
                         Case &H1 ' SQL batch
-                            Dim sSQL = Encoding.Unicode.GetString(aMessage, BitConverter.ToInt32(aMessage, 0), aMessage.Length - BitConverter.ToInt32(aMessage, 0))
+                            Dim iHeaders = BitConverter.ToInt32(aMessage, 0)
+                            Dim sSQL = Encoding.Unicode.GetString(aMessage, iHeaders, aMessage.Length - iHeaders)
                             If sSQL.Trim.Equals("Select * from U_FalWebStyle", StringComparison.OrdinalIgnoreCase) Then
                                 WriteTable(w, sFile)
                             Else
@@ -126,11 +127,11 @@ Public Module SqlServer
         w.Write(New Byte() {7, 5})
         w.Write(aCollation)
         w.Write(CByte(0))
-        Dim aProgram = Encoding.Unicode.GetBytes("SQL Server stand-in")
+        Const sProgram = "SQL Server stand-in"
         w.Write(CByte(&HAD)) ' LOGINACK: SQL, TDS 7.4, server version 11.0
-        w.Write(CUShort(10 + aProgram.Length))
-        w.Write(New Byte() {1, &H74, 0, 0, 4, aProgram.Length \ 2})
-        w.Write(aProgram)
+        w.Write(CUShort(10 + sProgram.Length * 2))
+        w.Write(New Byte() {1, &H74, 0, 0, 4})
+        WriteBVarChar(w, sProgram)
         w.Write(New Byte() {11, 0, 0, 0})
         WriteDone(w, 0, 0)
         Return True
