@@ -56,9 +56,10 @@ Public Class ucPI
                     ' Catch below reports it, and fields assigned before that point keep their new
                     ' values.
                     txtInstallationChargeCode.Text = (From el In sType.Elements("InstallationChargeCode") Select el).DefaultIfEmpty(New XElement("InstallationChargeCode", "")).Single.Value.Trim
-                    ' The text is cleared when the date does not parse, so the getter leaves ETA
-                    ' out of the XML.
-                    If Not DateTime.TryParse((From el In sType.Elements("ETA") Select el).DefaultIfEmpty(New XElement("ETA", "")).Single.Value.Trim, dtpETA.Value) Then dtpETA.Text = ""
+                    ' The date is parsed into dETA, so a failed parse writes nothing into the picker.
+                    ' The text is cleared instead, and the getter leaves ETA out of the XML.
+                    Dim dETA As Date
+                    If DateTime.TryParse((From el In sType.Elements("ETA") Select el).DefaultIfEmpty(New XElement("ETA", "")).Single.Value.Trim, dETA) Then dtpETA.Value = dETA Else dtpETA.Text = ""
                     txtColour.Text = (From el In sType.Elements("Colour") Select el).DefaultIfEmpty(New XElement("Colour", "")).Single.Value.Trim
                     txtSize.Text = (From el In sType.Elements("Size") Select el).DefaultIfEmpty(New XElement("Size", "")).Single.Value.Trim
                     txtStyle.Text = (From el In sType.Elements("Style") Select el).DefaultIfEmpty(New XElement("Style", "")).Single.Value.Trim
