@@ -24,8 +24,8 @@ Public Class ucPI
         Get
             ' Only non-empty fields become elements, so an all-empty control produces a bare
             ' WebData element.
-            Dim sType = New XElement("WebData", "")
-            With sType
+            Dim oWebData = New XElement("WebData", "")
+            With oWebData
                 If Not String.IsNullOrEmpty(txtInstallationChargeCode.Text) Then .Add(New XElement("InstallationChargeCode", txtInstallationChargeCode.Text))
                 ' ETA is written from Value, not Text, in SQL date format.
                 If Not String.IsNullOrEmpty(dtpETA.Text) Then .Add(New XElement("ETA", dtpETA.Value.GetSQLDateTime(False)))
@@ -33,7 +33,7 @@ Public Class ucPI
                 If Not String.IsNullOrEmpty(txtSize.Text) Then .Add(New XElement("Size", txtSize.Text))
                 If Not String.IsNullOrEmpty(txtStyle.Text) Then .Add(New XElement("Style", txtStyle.Text))
             End With
-            Return sType.ToString
+            Return oWebData.ToString
         End Get
         Set(value As String)
             ' Null and "" count as the same value, so clearing an already empty control does
@@ -44,25 +44,25 @@ Public Class ucPI
                 _UpdatingWebData = True
                 _LastValue = value
                 Try
-                    Dim sType = New XElement("WebData", "")
+                    Dim oWebData = New XElement("WebData", "")
                     ' Input that does not parse is treated as an empty WebData element, so every
                     ' field is cleared rather than left as it was.
                     Try
-                        sType = XElement.Parse(value)
+                        oWebData = XElement.Parse(value)
                     Catch
-                        sType = New XElement("WebData", "")
+                        oWebData = New XElement("WebData", "")
                     End Try
                     ' A missing element reads as "". A repeated element makes Single throw; the
                     ' Catch below reports it, and fields assigned before that point keep their new
                     ' values.
-                    txtInstallationChargeCode.Text = (From el In sType.Elements("InstallationChargeCode") Select el).DefaultIfEmpty(New XElement("InstallationChargeCode", "")).Single.Value.Trim
+                    txtInstallationChargeCode.Text = (From el In oWebData.Elements("InstallationChargeCode") Select el).DefaultIfEmpty(New XElement("InstallationChargeCode", "")).Single.Value.Trim
                     ' The date is parsed into dETA, so a failed parse writes nothing into the picker.
                     ' The text is cleared instead, and the getter leaves ETA out of the XML.
                     Dim dETA As Date
-                    If DateTime.TryParse((From el In sType.Elements("ETA") Select el).DefaultIfEmpty(New XElement("ETA", "")).Single.Value.Trim, dETA) Then dtpETA.Value = dETA Else dtpETA.Text = ""
-                    txtColour.Text = (From el In sType.Elements("Colour") Select el).DefaultIfEmpty(New XElement("Colour", "")).Single.Value.Trim
-                    txtSize.Text = (From el In sType.Elements("Size") Select el).DefaultIfEmpty(New XElement("Size", "")).Single.Value.Trim
-                    txtStyle.Text = (From el In sType.Elements("Style") Select el).DefaultIfEmpty(New XElement("Style", "")).Single.Value.Trim
+                    If DateTime.TryParse((From el In oWebData.Elements("ETA") Select el).DefaultIfEmpty(New XElement("ETA", "")).Single.Value.Trim, dETA) Then dtpETA.Value = dETA Else dtpETA.Text = ""
+                    txtColour.Text = (From el In oWebData.Elements("Colour") Select el).DefaultIfEmpty(New XElement("Colour", "")).Single.Value.Trim
+                    txtSize.Text = (From el In oWebData.Elements("Size") Select el).DefaultIfEmpty(New XElement("Size", "")).Single.Value.Trim
+                    txtStyle.Text = (From el In oWebData.Elements("Style") Select el).DefaultIfEmpty(New XElement("Style", "")).Single.Value.Trim
                     ' The style description is not stored in WebData. It is looked up from the
                     ' cached style table, case-insensitively.
                     If _sdWebStatusDesc.ContainsKey(txtStyle.Text.Trim) Then
