@@ -65,8 +65,8 @@ Public Class ucPI
                     txtStyle.Text = (From el In oWebData.Elements("Style") Select el).DefaultIfEmpty(New XElement("Style", "")).Single.Value.Trim
                     ' The style description is not stored in WebData. It is looked up from the
                     ' cached style table, case-insensitively.
-                    If _sdWebStatusDesc.ContainsKey(txtStyle.Text.Trim) Then
-                        txtStyleDesc.Text = _sdWebStatusDesc(txtStyle.Text.Trim)
+                    If _sdWebStyleDesc.ContainsKey(txtStyle.Text.Trim) Then
+                        txtStyleDesc.Text = _sdWebStyleDesc(txtStyle.Text.Trim)
                     Else
                         txtStyleDesc.Text = ""
                     End If
@@ -85,12 +85,12 @@ Public Class ucPI
     ''' Style code to description, cached from U_FalWebStyle. Keys differ only by more than letter
     ''' case, and they feed the style suggestions in sorted order.
     ''' </summary>
-    Dim _sdWebStatusDesc As New SortedDictionary(Of String, String)(New myCaseInsensitiveComparer(Of String))
+    Dim _sdWebStyleDesc As New SortedDictionary(Of String, String)(New myCaseInsensitiveComparer(Of String))
 
 
     Private Sub StyleValidated(sender As Object, e As EventArgs) Handles txtStyle.Validated
-        If _sdWebStatusDesc.ContainsKey(txtStyle.Text.Trim) Then
-            txtStyleDesc.Text = _sdWebStatusDesc(txtStyle.Text.Trim)
+        If _sdWebStyleDesc.ContainsKey(txtStyle.Text.Trim) Then
+            txtStyleDesc.Text = _sdWebStyleDesc(txtStyle.Text.Trim)
         Else
             txtStyleDesc.Text = ""
         End If
@@ -99,7 +99,7 @@ Public Class ucPI
         Try
             ' The table is written only for a new code or a changed trimmed description. The
             ' description comparison is case-sensitive.
-            If Not _sdWebStatusDesc.ContainsKey(txtStyle.Text.Trim) OrElse _sdWebStatusDesc(txtStyle.Text.Trim) <> txtStyleDesc.Text.Trim Then
+            If Not _sdWebStyleDesc.ContainsKey(txtStyle.Text.Trim) OrElse _sdWebStyleDesc(txtStyle.Text.Trim) <> txtStyleDesc.Text.Trim Then
                 Dim sConnectionString = GetConnectionString()
                 Using oConnection As New SqlConnection(sConnectionString)
                     ' Upsert keyed on WSCode. The Insert has no column list, so it depends on the
@@ -125,10 +125,10 @@ Public Class ucPI
                 End Using
                 ' The cache is updated only after the database write succeeds. A failed write
                 ' leaves the cache and suggestions unchanged.
-                If _sdWebStatusDesc.ContainsKey(txtStyle.Text.Trim) Then
-                    _sdWebStatusDesc(txtStyle.Text.Trim) = txtStyleDesc.Text.Trim
+                If _sdWebStyleDesc.ContainsKey(txtStyle.Text.Trim) Then
+                    _sdWebStyleDesc(txtStyle.Text.Trim) = txtStyleDesc.Text.Trim
                 Else
-                    _sdWebStatusDesc.Add(txtStyle.Text.Trim, txtStyleDesc.Text.Trim)
+                    _sdWebStyleDesc.Add(txtStyle.Text.Trim, txtStyleDesc.Text.Trim)
                 End If
                 SetAutoCompleteStyle()
             End If
@@ -271,7 +271,7 @@ Public Class ucPI
         txtStyle.AutoCompleteSource = AutoCompleteSource.CustomSource
         ' The list is rebuilt from scratch so updated and added codes appear exactly once.
         txtStyle.AutoCompleteCustomSource.Clear()
-        txtStyle.AutoCompleteCustomSource.AddRange(_sdWebStatusDesc.Keys.ToArray)
+        txtStyle.AutoCompleteCustomSource.AddRange(_sdWebStyleDesc.Keys.ToArray)
     End Sub
     Private Sub btnMenu_Click(sender As Object, e As EventArgs) Handles btnMenu.Click
         ContextMenuStrip.Show(MousePosition)
@@ -296,7 +296,7 @@ Public Class ucPI
                             While oReader.Read()
                                 ' Column 0 is the code and column 1 the description. A duplicate
                                 ' key throws; the Catch reports it and keeps the rows read so far.
-                                _sdWebStatusDesc.Add(oReader(0).ToString, oReader(1).ToString)
+                                _sdWebStyleDesc.Add(oReader(0).ToString, oReader(1).ToString)
                             End While
                         End Using
                         oConnection.Close()
